@@ -64,7 +64,7 @@ Partial Friend Class frmGeometryEditor
         ToolTips.SetToolTip(Me.btnPreviewColorSelectObject, My.Resources.frmGeometryEditorStrings.ttpPreviewColor)
         ToolTips.SetToolTip(Me.btnPreviewColorClipboard, My.Resources.frmGeometryEditorStrings.ttpPreviewColorClipboard)
         ToolTips.SetToolTip(Me.chkShowSelectedGeometry, My.Resources.frmGeometryEditorStrings.ttpPreviewOnOff)
-        ToolTips.SetToolTip(Me.chkShowSelectedGeometry, My.Resources.frmGeometryEditorStrings.ttpPreviewClipboardOnOff)
+        ToolTips.SetToolTip(Me.chkShowClipboardGeometry, My.Resources.frmGeometryEditorStrings.ttpPreviewClipboardOnOff)
         ToolTips.SetToolTip(Me.lblGeometryFieldname, My.Resources.frmGeometryEditorStrings.ttpGeometryFieldname)
         ToolTips.SetToolTip(Me.btnSave, My.Resources.frmGeometryEditorStrings.ttpSave)
         ToolTips.SetToolTip(Me.btnCopy, My.Resources.frmGeometryEditorStrings.ttpCopy)
@@ -157,7 +157,7 @@ Partial Friend Class frmGeometryEditor
             End If
             ' ReleaseComObject followed by a forced collection frees the COM reference now instead
             ' of at some later finalizer run.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(objPreviewService)
+            If System.Runtime.InteropServices.Marshal.IsComObject(objPreviewService) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objPreviewService)
             objPreviewService = Nothing
             GC.Collect()
             GC.WaitForPendingFinalizers()
@@ -204,6 +204,17 @@ Partial Friend Class frmGeometryEditor
         objSelectedRecordObject = SelectedObject
         Return objSelectedRecordObject
     End Function
+
+    ''' <summary>
+    ''' Shows the geometry field's name, marked where the geometry is read-only; only where it is not
+    ''' can the tree's labels be edited and Save be pressed.
+    ''' </summary>
+    Private Sub ConfigureFormLayout(ByVal Geometryfieldname As String, ByVal GeometrySubtype As gmgstGeometrySubtype, ByVal GeometryIsReadonly As Boolean)
+        lblGeometryFieldname.Text = Geometryfieldname & If(GeometryIsReadonly, cPropertyLabelReadOnlySuffix, "")
+        tvSelectedGeometry.LabelEdit = Not GeometryIsReadonly
+        btnSave.Enabled = Not GeometryIsReadonly
+        SetButtonEnableStatus()
+    End Sub
 
     ''' <summary>
     ''' Lookup order is the object's GeometryFieldName (only for the two listed types), then the
@@ -266,7 +277,7 @@ Partial Friend Class frmGeometryEditor
             objGeometryStorageService.StorageToGeometry(GeometryBLOB, objGeometryObject)
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(objGeometryStorageService)
+        If System.Runtime.InteropServices.Marshal.IsComObject(objGeometryStorageService) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objGeometryStorageService)
         objGeometryStorageService = Nothing
         GC.Collect()
         GC.WaitForPendingFinalizers()
@@ -287,13 +298,20 @@ Partial Friend Class frmGeometryEditor
             objGeometryStorageService.GeometryToStorage(GeometryObject, objGeometryBLOB)
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(objGeometryStorageService)
+        If System.Runtime.InteropServices.Marshal.IsComObject(objGeometryStorageService) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objGeometryStorageService)
         objGeometryStorageService = Nothing
         GC.Collect()
         GC.WaitForPendingFinalizers()
 
         Return objGeometryBLOB
 
+    End Function
+
+    ''' <summary>
+    ''' An independent copy, through a round trip through the storage format.
+    ''' </summary>
+    Private Function CloneGeometryObject(ByVal GeometryObject As Object) As Object
+        Return GetGeometryFromBLOB(GetBLOBFromGeometry(GeometryObject))
     End Function
 
     ''' <summary>
@@ -382,5 +400,24 @@ Partial Friend Class frmGeometryEditor
         Next
 
         Return varGeometryCollectionSubtype
+    End Function
+
+    Private Function GetGeometryTypeFromTextinformation(ByVal GeometryTypeName As String) As gmgstGeometrySubtype
+        Select Case GeometryTypeName
+            Case gmgtGeometryType.PointGeometry, gmgtGeometryType.OrientedPointGeometry
+                Return gmgstGeometrySubtype.Point
+            Case gmgtGeometryType.TextPointGeometry
+                Return gmgstGeometrySubtype.Text
+            Case gmgtGeometryType.LineGeometry, gmgtGeometryType.ArcGeometry, gmgtGeometryType.PolylineGeometry, gmgtGeometryType.CompositePolylineGeometry
+                Return gmgstGeometrySubtype.Line
+            Case gmgtGeometryType.PolygonGeometry, gmgtGeometryType.BoundaryGeometry, gmgtGeometryType.RectangleGeometry, gmgtGeometryType.CompositePolygonGeometry
+                Return gmgstGeometrySubtype.Area
+            Case gmgtGeometryType.GeometryCollection
+                Return gmgstGeometrySubtype.Compound
+            Case gmgtGeometryType.RasterGeometry
+                Return gmgstGeometrySubtype.Coverage
+            Case Else
+                Return gmgstGeometrySubtype.unknown
+        End Select
     End Function
 End Class

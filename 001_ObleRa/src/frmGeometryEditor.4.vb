@@ -37,10 +37,12 @@ Partial Friend Class frmGeometryEditor
             'Move down all points (children) according to the new insert
             For ii As Integer = tvSelectedGeometry.SelectedNode.Parent.Nodes.Count - 1 To tvSelectedGeometry.SelectedNode.Index + 1 Step -1
                 CopyPointOrVectorNodeLabels(tvSelectedGeometry.SelectedNode.Parent.Nodes.Item(ii - 1), tvSelectedGeometry.SelectedNode.Parent.Nodes.Item(ii))
+                tvSelectedGeometry.SelectedNode.Parent.Nodes.Item(ii).Tag = tvSelectedGeometry.SelectedNode.Parent.Nodes.Item(ii - 1).Tag
             Next
 
             'Add the new point to the LinearRing
             tvSelectedGeometry.SelectedNode.Parent.Tag.Add(ptNew, tvSelectedGeometry.SelectedNode.Index + 1)
+            tvSelectedGeometry.SelectedNode.Tag = ptNew
 
             CopyPointOrVectorNodeLabels(tnClipboardNode, tvSelectedGeometry.SelectedNode)
 
@@ -190,6 +192,7 @@ Partial Friend Class frmGeometryEditor
             ' Rebuilds the children of each node from the selected one down to the one before the
             ' last, which is removed afterwards.
             Do While Not IsNothing(tnPoint.NextNode)
+                tnPoint.Tag = tnPoint.NextNode.Tag
                 tnPoint.Nodes.Clear()
                 Dim tnNewPoint As TreeNode = FillPointIntoTreeview(tnPoint, tnPoint.Tag, tnPoint.Text)
                 For idxPoint As Integer = 0 To tnNewPoint.Nodes.Count - 1
@@ -265,6 +268,28 @@ Partial Friend Class frmGeometryEditor
         Me.Cursor = Cursors.Default
     End Sub
 
+    ''' <summary>
+    ''' Puts the selected part on the clipboard list as its new current entry. A number property or
+    ''' its value goes there as a root whose text is the number, with no children.
+    ''' </summary>
+    Private Sub cmnuCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuCopy.Click, btnCopy.Click
+        tvGeometryClipboard.BeginUpdate()
+        ResetClipboardNodeFormate(tnClipboardNode)
+        With tvSelectedGeometry.SelectedNode
+            If IsNothing(.Tag) Then
+                tnClipboardNode = tvGeometryClipboard.Nodes.Add(If(.Nodes.Count = 0, .Text, .FirstNode.Text))
+            Else
+                CopyTagdataAndFillInClipboardTreeview(.Tag)
+            End If
+        End With
+        HighlightClipboardNode(tnClipboardNode)
+        tvGeometryClipboard.SelectedNode = tnClipboardNode
+        tnClipboardNode.Expand()
+        tvGeometryClipboard.EndUpdate()
+        SetButtonEnableStatus()
+        ShowPreview()
+    End Sub
+
     Private Sub cmnuCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuCut.Click, btnCut.Click
         ' Copy must run first, because the delete removes the node the copy reads.
         cmnuCopy_Click(sender, e)
@@ -280,7 +305,20 @@ Partial Friend Class frmGeometryEditor
     Private Sub cmnuPointDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuPointDown.Click, btnPointDown.Click
         If IsNothing(tvSelectedGeometry.SelectedNode) Then Exit Sub
         SwapNodes(tvSelectedGeometry.SelectedNode, tvSelectedGeometry.SelectedNode.NextNode)
-        tvSelectedGeometry.SelectedNode = tvSelectedGeometry.SelectedNode.PrevNode
+        tvSelectedGeometry.SelectedNode = tvSelectedGeometry.SelectedNode.NextNode
     End Sub
 
 End Class
+
+''' <summary>
+''' Lets a With block on a tree node hand the node itself on.
+''' </summary>
+Module TreeNodeExtensions
+
+    <Extension()> _
+    Friend Function Self(ByVal Node As TreeNode) As TreeNode
+        Return Node
+    End Function
+
+End Module
+

@@ -260,4 +260,49 @@ Partial Friend Class frmGeometryEditor
 
     Return vHasGeometry
   End Function
+
+  ''' <summary>
+  ''' The root geometry, a "Holes" node, a member of a GeometryCollection or CompositePolylineGeometry,
+  ''' and a point of a Points collection that isn't marked read-only: the cases of cmnuDelete_Click.
+  ''' </summary>
+  Private Function DeleteStatus() As Boolean
+    Dim tnSelected As TreeNode = tvSelectedGeometry.SelectedNode
+
+    If bolGeometryIsReadonly OrElse IsNothing(tnSelected) OrElse IsNothing(tnSelected.Tag) Then
+      Return False
+    ElseIf IsNothing(tnSelected.Parent) OrElse tnSelected.Text = "Holes" Then
+      Return True
+    ElseIf TypeOf tnSelected.Tag Is point Then
+      Return TypeOf tnSelected.Parent.Tag Is Points AndAlso Not tnSelected.Text Like "* (readonly)*"
+    Else
+      Return tnSelected.Parent.Tag.Type = "GeometryCollection" OrElse tnSelected.Parent.Tag.Type = "CompositePolylineGeometry"
+    End If
+  End Function
+
+  ''' <summary>
+  ''' A point of a Points collection with a neighbour on that side, neither of them read-only.
+  ''' </summary>
+  Private Function PointUpDownStatus(ByVal Down As Boolean) As Boolean
+    Dim tnSelected As TreeNode = tvSelectedGeometry.SelectedNode
+
+    If bolGeometryIsReadonly OrElse IsNothing(tnSelected) OrElse Not TypeOf tnSelected.Tag Is point OrElse Not TypeOf tnSelected.Parent.Tag Is Points Then
+      Return False
+    End If
+    Dim tnNeighbour As TreeNode = If(Down, tnSelected.NextNode, tnSelected.PrevNode)
+    Return Not IsNothing(tnNeighbour) AndAlso Not tnSelected.Text Like "* (readonly)*" AndAlso Not tnNeighbour.Text Like "* (readonly)*"
+  End Function
+
+  Private Function ReverseDirectionStatus() As Boolean
+    Dim tnSelected As TreeNode = tvSelectedGeometry.SelectedNode
+
+    If bolGeometryIsReadonly OrElse IsNothing(tnSelected) OrElse IsNothing(tnSelected.Tag) OrElse TypeOf tnSelected.Tag Is point _
+            OrElse TypeOf tnSelected.Tag Is Vector OrElse TypeOf tnSelected.Tag Is Points Then
+      Return False
+    End If
+    Select Case tnSelected.Tag.Type
+      Case "LineGeometry", "ArcGeometry", "PolylineGeometry", "PolygonGeometry", "CompositePolylineGeometry", "CompositePolygonGeometry"
+        Return True
+    End Select
+    Return False
+  End Function
 End Class

@@ -95,7 +95,7 @@ Partial Friend Class frmGeometryEditor
         objStyleService = objGeoApp.CreateService("GeoMedia.StyleService")
         objStyleService.GetStyle("Compound Style", stydefCompoundStyle)
         objStyleService.GetStyle("Text Style", stydefTextStyle)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(objStyleService)
+        If System.Runtime.InteropServices.Marshal.IsComObject(objStyleService) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objStyleService)
         objStyleService = Nothing
         GC.Collect()
         GC.WaitForPendingFinalizers()

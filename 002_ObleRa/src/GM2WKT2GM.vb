@@ -154,7 +154,7 @@ Public Module GM2WKT2GM
     End Function
 
     <Flags()> _
-    Private Enum GeometryType
+    Friend Enum GeometryType
         Point = 1
         LineString = 2
         Polygon = 4
@@ -166,7 +166,7 @@ Public Module GM2WKT2GM
     ''' Polygon, while a mix yields a combined value that matches no member (e.g. 3 for points plus
     ''' lines). Members of other types add no flag, and an empty collection yields 0.
     ''' </summary>
-    Private Function GetGeometryCollectionType(ByVal GeometryCollObject As GeometryCollection) As GeometryType
+    Friend Function GetGeometryCollectionType(ByVal GeometryCollObject As GeometryCollection) As GeometryType
         Dim gt As GeometryType, i As Integer
         For i = 1 To GeometryCollObject.Count
             Select Case GeometryCollObject.Item(i).Type
@@ -192,14 +192,12 @@ Public Module GM2WKT2GM
 
             Select Case WKTtype
                 Case "POINT", "POINT Z", "POINT M", "POINT ZM"
-                    newGMPoint = CType(Activator.CreateInstance( _
-                            Type.GetTypeFromCLSID(New Guid("F9739B88-B49B-11CF-ABF0-08003601B769"))), OrientedPointGeometry)
+                    newGMPoint = CType(CreateObject("GeoMedia.OrientedPointGeometry"), OrientedPointGeometry)
                     newGMPoint.Origin = PointGeometryFromWKTCoords(Split(WKTData, " "))
                     Return newGMPoint
 
                 Case "LINESTRING", "LINESTRING Z", "LINESTRING M", "LINESTRING ZM"
-                    newGMLineString = CType(Activator.CreateInstance( _
-                            Type.GetTypeFromCLSID(New Guid("F9739B82-B49B-11CF-ABF0-08003601B769"))), PolylineGeometry)
+                    newGMLineString = CType(CreateObject("GeoMedia.PolylineGeometry"), PolylineGeometry)
                     arrPts = Split(WKTData, ",")
                     For i = 0 To arrPts.Length - 1
                         newGMLineString.Points.Add( _
@@ -213,8 +211,7 @@ Public Module GM2WKT2GM
                     ' rest become holes, each parsed as its own polygon.
                     If InStr(WKTData, "|") > 0 Then
                         'represents a GM polygon with holes
-                        newGMBoundary = CType(Activator.CreateInstance( _
-                                Type.GetTypeFromCLSID(New Guid("F9739B85-B49B-11CF-ABF0-08003601B769"))), BoundaryGeometry)
+                        newGMBoundary = CType(CreateObject("GeoMedia.BoundaryGeometry"), BoundaryGeometry)
                         arrHoles = Split(WKTData, "|")
                         newGMBoundary.Exterior = WKT2Geometry("POLYGON (" & arrHoles(0) & ")")
                         For i = 1 To arrHoles.Length - 1
@@ -226,8 +223,7 @@ Public Module GM2WKT2GM
                         ' Strips the ring's own parentheses, e.g. "(0 0,1 0,1 1,0 0)" becomes "0
                         ' 0,1 0,1 1,0 0".
                         WKTData = Mid(WKTData, 2, WKTData.Length - 2).Trim
-                        newGMPolygon = CType(Activator.CreateInstance( _
-                                Type.GetTypeFromCLSID(New Guid("F9739B83-B49B-11CF-ABF0-08003601B769"))), PolygonGeometry)
+                        newGMPolygon = CType(CreateObject("GeoMedia.PolygonGeometry"), PolygonGeometry)
                         arrPts = Split(WKTData, ",")
                         For i = 0 To arrPts.Length - 1
                             newGMPolygon.Points.Add( _
@@ -237,8 +233,7 @@ Public Module GM2WKT2GM
                     End If
 
                 Case "MULTIPOINT", "MULTIPOINT Z", "MULTIPOINT M", "MULTIPOINT ZM"
-                    newGMMultiPoint = CType(Activator.CreateInstance( _
-                            Type.GetTypeFromCLSID(New Guid("F9739B86-B49B-11CF-ABF0-08003601B769"))), GeometryCollection)
+                    newGMMultiPoint = CType(CreateObject("GeoMedia.GeometryCollection"), GeometryCollection)
                     ' Accepts both "MULTIPOINT ((1 2),(3 4))" and "MULTIPOINT (1 2,3 4)".
                     If InStr(WKTData, "|") > 0 Then
                         '"(x), (y)" format was used
@@ -258,8 +253,7 @@ Public Module GM2WKT2GM
                     Return newGMMultiPoint
 
                 Case "MULTILINESTRING", "MULTILINESTRING Z", "MULTILINESTRING M", "MULTILINESTRING ZM"
-                    newGMMultiLinestring = CType(Activator.CreateInstance( _
-                            Type.GetTypeFromCLSID(New Guid("F9739B86-B49B-11CF-ABF0-08003601B769"))), GeometryCollection)
+                    newGMMultiLinestring = CType(CreateObject("GeoMedia.GeometryCollection"), GeometryCollection)
                     arrGeom = Split(WKTData, "|")
                     For i = 0 To arrGeom.Length - 1
                         newGMMultiLinestring.Add( _
@@ -275,8 +269,7 @@ Public Module GM2WKT2GM
                     ' separators intact. Example: "((0 0,1 0,1 1,0 0))|((5 5,6 5,6 6,5 5))" splits
                     ' into "((0 0,1 0,1 1,0 0))" and "((5 5,6 5,6 6,5 5))".
                     WKTData = Replace(WKTData, "))|((", "))/((")
-                    newGMMultiPolygon = CType(Activator.CreateInstance( _
-                            Type.GetTypeFromCLSID(New Guid("F9739B86-B49B-11CF-ABF0-08003601B769"))), GeometryCollection)
+                    newGMMultiPolygon = CType(CreateObject("GeoMedia.GeometryCollection"), GeometryCollection)
                     arrGeom = Split(WKTData, "/")
                     For i = 0 To arrGeom.Length - 1
                         newGMMultiPolygon.Add( _
@@ -297,8 +290,7 @@ Public Module GM2WKT2GM
 
                         End If
                     Next
-                    newGMCompositeGeometry = CType(Activator.CreateInstance( _
-                             Type.GetTypeFromCLSID(New Guid("F9739B86-B49B-11CF-ABF0-08003601B769"))), GeometryCollection)
+                    newGMCompositeGeometry = CType(CreateObject("GeoMedia.GeometryCollection"), GeometryCollection)
                     arrGeom = Split(WKTData, "\")
                     For i = 0 To arrGeom.Length - 1
                         newGMCompositeGeometry.Add( _
@@ -353,8 +345,7 @@ Public Module GM2WKT2GM
     ''' an empty item that CDbl cannot convert.
     ''' </summary>
     Private Function PointGeometryFromWKTCoords(ByVal PointCoords() As String) As point
-        Dim newGMPoint As point = CType(Activator.CreateInstance( _
-                            Type.GetTypeFromCLSID(New Guid("A4245C90-B00D-11CF-ABEF-08003601B769"))), point)
+        Dim newGMPoint As point = CType(CreateObject("GeoMedia.Point"), point)
         newGMPoint.X = CDbl(PointCoords(0))
         newGMPoint.Y = CDbl(PointCoords(1))
         ' A third value is stored as Z whether it was written as Z or M. A fourth value is
