@@ -119,4 +119,103 @@ Public Class EditorTests
         Assert.Equal(10.0, Editor.tvGeometryClipboard.Nodes(0).Tag.X)
     End Sub
 
+    <Fact>
+    Public Sub ReplaceSetsANumberAPointAPointListAndAnExterior()
+        Dim Host As New Host("GEOMETRYCOLLECTION (LINESTRING (0 0, 1 1), LINESTRING (5 5, 6 6, 7 7))")
+        Dim Editor = Host.Open()
+        Host.SelectNode(1, 0, 1, 1, 0)
+        Editor.btnCopy.PerformClick()
+        Assert.Equal({"6", "0"}, {Editor.tvGeometryClipboard.Nodes(0).Text, CStr(Editor.tvGeometryClipboard.Nodes(0).Nodes.Count)})
+        Host.SelectNode(0, 0, 0, 0, 0)
+        Editor.btnReplace.PerformClick()
+        Host.SelectNode(1, 0, 2)
+        Editor.btnCopy.PerformClick()
+        Host.SelectNode(0, 0, 1)
+        Editor.btnReplace.PerformClick()
+        Assert.Equal("MultiLineString ((6.0 0.0, 7.0 7.0), (5.0 5.0, 6.0 6.0, 7.0 7.0))", Host.EditedWKT())
+        Assert.Equal("7", Editor.tvSelectedGeometry.Nodes(0).Nodes(0).Nodes(0).Nodes(1).Nodes(0).Nodes(0).Text)
+        Host.SelectNode(1, 0)
+        Editor.btnCopy.PerformClick()
+        Host.SelectNode(0, 0)
+        Editor.btnReplace.PerformClick()
+        Dim PointsNode = Editor.tvSelectedGeometry.SelectedNode
+        Assert.Equal({"Points", "Item(3)"}, {PointsNode.Text, PointsNode.LastNode.Text})
+        AssertRowsFollowPoints(PointsNode)
+        Assert.Equal("LineString (5.0 5.0, 6.0 6.0, 7.0 7.0)", Geometry2WKT(PointsNode.Parent.Tag, 1))
+
+        Host = New Host("POLYGON ((0 0, 10 0, 10 10, 0 0), (1 1, 2 1, 2 2, 1 1))")
+        Editor = Host.Open()
+        Host.SelectNode(1, 0)
+        Editor.btnCopy.PerformClick()
+        Assert.Equal("Exterior: PolygonGeometry", Host.SelectNode(0).Text)
+        Editor.btnReplace.PerformClick()
+        Assert.Equal("Polygon ((1.0 1.0, 2.0 1.0, 2.0 2.0, 1.0 1.0), (1.0 1.0, 2.0 1.0, 2.0 2.0, 1.0 1.0))", Host.EditedWKT())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesAHoleTheHolesAMemberAndTheWholeGeometry()
+        Dim Host As New Host("POLYGON ((0 0, 10 0, 10 10, 0 0), (1 1, 2 1, 2 2, 1 1), (3 3, 4 3, 4 4, 3 3))")
+        Dim Editor = Host.Open()
+        Host.SelectNode(1, 0)
+        Editor.btnDelete.PerformClick()
+        Assert.Equal("Polygon ((0.0 0.0, 10.0 0.0, 10.0 10.0, 0.0 0.0), (3.0 3.0, 4.0 3.0, 4.0 4.0, 3.0 3.0))", Host.EditedWKT())
+        Assert.Equal(1, Editor.tvSelectedGeometry.Nodes(0).Nodes(1).Nodes.Count)
+        Host.SelectNode(1)
+        Editor.btnDelete.PerformClick()
+        Assert.Equal("PolygonGeometry", Editor.tvSelectedGeometry.Nodes(0).Text)
+
+        Host = New Host("GEOMETRYCOLLECTION (POINT (1 2), LINESTRING (0 0, 1 1))")
+        Editor = Host.Open()
+        Host.SelectNode(0)
+        Editor.btnDelete.PerformClick()
+        Assert.Equal("LineString (0.0 0.0, 1.0 1.0)", Host.EditedWKT())
+        Host.SelectNode()
+        Assert.Equal({"Delete selected geometry"}, Host.Pressing("Yes", Sub() Editor.btnDelete.PerformClick()))
+        Assert.Equal("no geometry", Editor.tvSelectedGeometry.Nodes(0).Text)
+        Editor.btnSave.PerformClick()
+        Assert.True(IsDBNull(Host.Field.Value))
+    End Sub
+
+    <Fact>
+    Public Sub PointUpAndDownSwapThePointsAndTheSelectionFollows()
+        Dim Host As New Host("LINESTRING (0 0, 1 1, 2 2)")
+        Dim Editor = Host.Open()
+        Host.SelectNode(0, 0)
+        Editor.btnPointDown.PerformClick()
+        Assert.Equal("LineString (1.0 1.0, 0.0 0.0, 2.0 2.0)", Host.EditedWKT())
+        Assert.Equal("Item(2)", Editor.tvSelectedGeometry.SelectedNode.Text)
+        Editor.btnPointDown.PerformClick()
+        Editor.btnPointUp.PerformClick()
+        Assert.Equal("LineString (1.0 1.0, 0.0 0.0, 2.0 2.0)", Host.EditedWKT())
+        Assert.Equal("Item(2)", Editor.tvSelectedGeometry.SelectedNode.Text)
+        AssertRowsFollowPoints(Editor.tvSelectedGeometry.Nodes(0).Nodes(0))
+    End Sub
+
+    <Fact>
+    Public Sub ReverseTurnsPolygonsLinesArcsAndComposites()
+        Dim Host As New Host("POLYGON ((0 0, 10 0, 10 10, 0 0))")
+        Dim Editor = Host.Open()
+        Editor.btnReverse.PerformClick()
+        Assert.Equal("Polygon ((0.0 0.0, 10.0 10.0, 10.0 0.0, 0.0 0.0))", Host.EditedWKT())
+        Assert.Equal({"Item(1) (readonly)", "Item(2)", "Item(3)", "Item(4) (readonly)"}, Editor.tvSelectedGeometry.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(Node) Node.Text))
+
+        Dim Arc As New ArcGeometry
+        Arc.End.X = 4
+        Host = New Host(Arc)
+        Editor = Host.Open()
+        Editor.btnReverse.PerformClick()
+        Arc = Editor.tvSelectedGeometry.Nodes(0).Tag
+        Assert.Equal({4.0, 0.0, -1.0}, {Arc.Start.X, Arc.End.X, Arc.Normal.K})
+        Assert.Equal({"4", "-1"}, {Editor.tvSelectedGeometry.Nodes(0).Nodes(0).Nodes(0).Nodes(0).Text, Editor.tvSelectedGeometry.Nodes(0).Nodes(4).LastNode.FirstNode.Text})
+
+        Dim Composite As New CompositePolylineGeometry
+        Composite.Add(WKT2Geometry("LINESTRING (0 0, 1 0)"))
+        Composite.Add(New LineGeometry With {.Start = New PBasic.point With {.X = 1}, .End = New PBasic.point With {.X = 1, .Y = 5}})
+        Host = New Host(Composite)
+        Editor = Host.Open()
+        Editor.btnReverse.PerformClick()
+        Assert.Equal("LineString (1.0 5.0, 1.0 0.0, 1.0 0.0, 0.0 0.0)", Host.EditedWKT())
+        Assert.Equal("LineGeometry", Editor.tvSelectedGeometry.Nodes(0).Nodes(0).Text)
+    End Sub
+
 End Class
