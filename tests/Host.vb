@@ -67,7 +67,8 @@ Friend Class Host
                                          For Each Dialog As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                              If Dialog.Modal AndAlso Dialog.Visible AndAlso Answered.Add(Dialog) Then
                                                  Titles.Add(Dialog.Text)
-                                                 Answer(Dialog)
+                                                 ' Answered after the tick, so that the timer ticks again for a dialog that the answer opens.
+                                                 Dialog.BeginInvoke(Sub() Answer(Dialog))
                                              End If
                                          Next
                                      End Sub

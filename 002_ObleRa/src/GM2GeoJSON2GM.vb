@@ -30,11 +30,11 @@ Public Module GM2GeoJSON2GM
                 Return GeoJSONObject("LineString", Positions(GeometryObject, NumDigitsAfterDecimal, IncludeZ))
 
             Case "PolygonGeometry", "CompositePolygonGeometry"
-                Return GeoJSONObject("Polygon", New JArray(Positions(GeometryObject, NumDigitsAfterDecimal, IncludeZ)))
+                Return GeoJSONObject("Polygon", New JArray From {Positions(GeometryObject, NumDigitsAfterDecimal, IncludeZ)})
 
             Case "BoundaryGeometry"
                 ' The exterior is the first ring and each hole a further one.
-                Dim Rings As New JArray(Positions(GeometryObject.Exterior, NumDigitsAfterDecimal, IncludeZ))
+                Dim Rings As New JArray From {Positions(GeometryObject.Exterior, NumDigitsAfterDecimal, IncludeZ)}
                 For Each Hole As Object In GeometryObject.Holes
                     Rings.Add(Positions(Hole, NumDigitsAfterDecimal, IncludeZ))
                 Next
