@@ -4,7 +4,8 @@
 Friend Class frmInfo
 
     Private Sub frmInfo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        With My.Application.Info
+        ' The add-in's own assembly, not the host program's.
+        With New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(frmInfo).Assembly)
             Text = .ProductName
             lblInfo.Text = .ProductName & ControlChars.NewLine & .Version.ToString() & ControlChars.NewLine & .Copyright
         End With
