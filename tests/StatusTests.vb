@@ -22,7 +22,8 @@ Public Class StatusTests
         Assert.Equal("Copy Delete Cut PointDown", States(Host, 0, 0, 1))
         Assert.Equal("Copy Delete Cut PointUp", States(Host, 0, 0, 3))
         Assert.Equal("Copy Delete Cut", States(Host, 1))
-        Assert.Equal("Copy Delete Cut Reverse", States(Host, 1, 0))
+        ' The only hole goes with its "Holes" node.
+        Assert.Equal("Copy Reverse", States(Host, 1, 0))
         Assert.Equal("Copy", States(Host, 0, 0, 1, 0))
         Assert.Equal("Copy", States(Host, 0, 0, 1, 0, 0))
 
@@ -36,6 +37,25 @@ Public Class StatusTests
         Host = New Host(New RasterGeometry, 4)
         Host.Open()
         Assert.Equal("Delete Cut", States(Host))
+    End Sub
+
+    ''' <summary>Delete and Insert before change the points while the same node stays selected.</summary>
+    <Fact>
+    Public Sub AnEditThatKeepsTheSelectedNodeSetsTheButtonsAgain()
+        Dim Host As New Host("POLYGON ((0 0, 10 0, 10 10, 0 10, 0 0))")
+        Host.Open()
+        Host.SelectNode(0, 3)
+        Host.Editor.btnDelete.PerformClick()
+        Assert.Equal("Copy", States(Host, 0, 3))
+
+        Host = New Host("LINESTRING (1 1, 2 2, 3 3)")
+        Host.Open()
+        Host.SelectNode(0, 1)
+        Host.Editor.btnDelete.PerformClick()
+        Assert.Equal("Copy Delete Cut PointUp", States(Host, 0, 1))
+        Host.Editor.btnCopy.PerformClick()
+        Host.Editor.btnInsertBefore.PerformClick()
+        Assert.Equal("Copy Delete Cut PointUp PointDown", States(Host, 0, 1))
     End Sub
 
     <Fact>

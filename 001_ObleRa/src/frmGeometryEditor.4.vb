@@ -71,6 +71,8 @@ Partial Friend Class frmGeometryEditor
         ShowPreview()
         tvSelectedGeometry.EndUpdate()
         tvSelectedGeometry.ResumeLayout()
+        ' The selected node may stay the same while the tree changes, so no AfterSelect sets the buttons.
+        SetButtonEnableStatus()
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -163,6 +165,7 @@ Partial Friend Class frmGeometryEditor
         ShowPreview()
         tvSelectedGeometry.EndUpdate()
         tvSelectedGeometry.ResumeLayout()
+        SetButtonEnableStatus()
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -265,6 +268,7 @@ Partial Friend Class frmGeometryEditor
         ShowPreview()
         tvSelectedGeometry.EndUpdate()
         tvSelectedGeometry.ResumeLayout()
+        SetButtonEnableStatus()
         Me.Cursor = Cursors.Default
     End Sub
 

@@ -264,6 +264,7 @@ Partial Friend Class frmGeometryEditor
   ''' <summary>
   ''' The root geometry, a "Holes" node, a member of a GeometryCollection or CompositePolylineGeometry,
   ''' and a point of a Points collection that isn't marked read-only: the cases of cmnuDelete_Click.
+  ''' A member of a Holes collection only where another hole remains; the last goes with "Holes".
   ''' </summary>
   Private Function DeleteStatus() As Boolean
     Dim tnSelected As TreeNode = tvSelectedGeometry.SelectedNode
@@ -275,7 +276,8 @@ Partial Friend Class frmGeometryEditor
     ElseIf TypeOf tnSelected.Tag Is point Then
       Return TypeOf tnSelected.Parent.Tag Is Points AndAlso Not tnSelected.Text Like "* (readonly)*"
     Else
-      Return tnSelected.Parent.Tag.Type = "GeometryCollection" OrElse tnSelected.Parent.Tag.Type = "CompositePolylineGeometry"
+      Return (tnSelected.Parent.Tag.Type = "GeometryCollection" AndAlso (tnSelected.Parent.Text <> "Holes" OrElse tnSelected.Parent.Tag.Count > 1)) _
+              OrElse tnSelected.Parent.Tag.Type = "CompositePolylineGeometry"
     End If
   End Function
 
