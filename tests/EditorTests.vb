@@ -8,13 +8,24 @@ Public Class EditorTests
     <Fact>
     Public Sub OpensTheEditorOnTheFeaturesGeometry()
         Dim Host As New Host(Triangle)
+        Dim Output = Console.Out, Drawn As New IO.StringWriter
+        Console.SetOut(Drawn)
         Dim Editor = Host.Open()
+        Console.SetOut(Output)
         Assert.True(Editor.Visible)
+        ' The first preview already has the selected object's colour.
+        Assert.StartsWith("Preview: GeometryCollection " & Global.ObleRa.My.MySettings.Default.PreviewColorSelectObject.Name & Environment.NewLine, Drawn.ToString())
         Dim Points = Editor.tvSelectedGeometry.Nodes(0).Nodes(0)
         Assert.Equal({"PolygonGeometry", "Points"}, {Points.Parent.Text, Points.Text})
         Assert.Equal({"Item(1) (readonly)", "Item(2)", "Item(3)", "Item(4) (readonly)"}, Points.Nodes.Cast(Of TreeNode).Select(Function(Node) Node.Text))
         Assert.Equal({"X", "10", "Y", "10"}, {Points.Nodes(2).Nodes(0).Text, Points.Nodes(2).Nodes(0).Nodes(0).Text, Points.Nodes(2).Nodes(1).Text, Points.Nodes(2).Nodes(1).Nodes(0).Text})
         Assert.Equal("Geometry", Editor.lblGeometryFieldname.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TheManualThatPicManualOpensStandsBesideTheAddIn()
+        Dim Folder = IO.Path.GetDirectoryName(GetType(GeometryEditorExtension).Assembly.Location)
+        Assert.True(IO.File.Exists(IO.Path.Combine(Folder, Global.ObleRa.My.Resources.frmGeometryEditorStrings.strManualFilenname)))
     End Sub
 
     <Fact>

@@ -13,7 +13,9 @@ Public Class GeometryEditorExtension
     Public Sub ExtensionClicked(ByVal GeoApp As Object, ByVal SelectedObject As Object)
         objGeoApp = GeoApp
         If IsNothing(frmEditor) Then frmEditor = New frmGeometryEditor
-        If Not IsNothing(frmEditor.ReadObjectInformation(SelectedObject)) Then frmEditor.Show()
+        ' Shown first, so that its Load has defined the preview styles before the feature is read and previewed.
+        frmEditor.Show()
+        If IsNothing(frmEditor.ReadObjectInformation(SelectedObject)) Then frmEditor.Hide()
     End Sub
 
 End Class
