@@ -143,4 +143,17 @@ Public Class ClipboardTests
         Assert.Empty(Map.Geometries)
     End Sub
 
+    <Fact>
+    Public Sub SavingOnePreviewColourKeepsTheOther()
+        Dim Settings = Global.ObleRa.My.MySettings.Default
+        ' Without the file that Mono keeps the user's settings in, both colours start at their defaults.
+        Dim Provider = GetType(Uri).Assembly.GetType("System.Configuration.CustomizableFileSettingsProvider")
+        IO.File.Delete(Provider.GetProperty("UserLocalFullPath", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing))
+        Settings.Reload()
+        Dim Editor = New Host("POINT (1 2)").Open()
+        Assert.Equal({"Color"}, Host.Pressing("OK", Sub() Editor.btnPreviewColorSelectObject.PerformClick()))
+        Dim Saved As New Global.ObleRa.My.MySettings
+        Assert.Equal({Color.Red, Color.Blue}, {Saved.PreviewColorSelectObject, Saved.PreviewColorClipboard})
+    End Sub
+
 End Class

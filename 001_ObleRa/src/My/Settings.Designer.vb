@@ -39,6 +39,16 @@ Namespace My
                 Me("PreviewColorClipboard") = value
             End Set
         End Property
+
+        ' Mono's settings provider writes a setting that still holds its default value as an empty
+        ' value, which reads back as no colour; giving each value its own PropertyValue again has
+        ' every setting saved with its value.
+        Public Overrides Sub Save()
+            For Each Value As Global.System.Configuration.SettingsPropertyValue In PropertyValues
+                Value.PropertyValue = Value.PropertyValue
+            Next
+            MyBase.Save()
+        End Sub
     End Class
 
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
