@@ -37,6 +37,19 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub TextsKeepTheDotUnderACultureWithADecimalComma()
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim WKT = "LineString (0.5 1.0, 2.0 1000.2)"
+            Assert.Equal(WKT, Geometry2WKT(WKT2Geometry(WKT), 1))
+            Assert.Equal(WKT, Geometry2WKT(GeoJSON2Geometry(Geometry2GeojsonObject(Host.Blob(WKT2Geometry(WKT)), 1)), 1))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GeoJSONRoundsAndWritesZOnlyWhenAsked()
         Dim Line As New LineGeometry
         Line.Start.X = 1.26

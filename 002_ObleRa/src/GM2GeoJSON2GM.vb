@@ -120,7 +120,7 @@ Public Module GM2GeoJSON2GM
 
     Private Function Coordinates2WKT(ByVal Coordinates As JToken) As String
         If Coordinates.First.Type <> JTokenType.Array Then
-            Return String.Join(" ", Coordinates.Select(Function(Value) CStr(Value.Value(Of Double)())))
+            Return String.Join(" ", Coordinates.Select(Function(Value) Value.Value(Of Double)().ToString("R", CultureInfo.InvariantCulture)))
         End If
         Return "(" & String.Join(",", Coordinates.Select(AddressOf Coordinates2WKT)) & ")"
     End Function

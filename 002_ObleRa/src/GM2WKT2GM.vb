@@ -122,13 +122,15 @@ Public Module GM2WKT2GM
 
             Case "BoundaryGeometry"
                 Dim i As Integer, strSimpleWKT As String = _
-                    SimpleGeometry2WKT(GeometryObject.Exterior, NumDigitsAfterDecimal, IncludeZ) & ", "
-                For i = 1 To GeometryObject.Holes.Count - 1
-                    strSimpleWKT &= (SimpleGeometry2WKT(GeometryObject.Holes.Item(i), _
-                        NumDigitsAfterDecimal, IncludeZ)) & ", "
-                Next
-                Return strSimpleWKT & (SimpleGeometry2WKT(GeometryObject.Holes.Item(GeometryObject.Holes.Count), _
+                    SimpleGeometry2WKT(GeometryObject.Exterior, NumDigitsAfterDecimal, IncludeZ)
+                For i = 1 To GeometryObject.Holes.Count
+                    strSimpleWKT &= ", " & (SimpleGeometry2WKT(GeometryObject.Holes.Item(i), _
                         NumDigitsAfterDecimal, IncludeZ))
+                Next
+                Return strSimpleWKT
+
+            Case "RasterGeometry", "RectangleGeometry"
+                Throw New Exception(My.Resources.GM2WKT2GM.errmsgNotSupportedGeometryType)
 
             Case Else
                 Return ""
@@ -142,14 +144,15 @@ Public Module GM2WKT2GM
         ' Builds a format with the requested number of decimals, capped at 27. Zero or a negative
         ' value gives "0", which rounds to whole numbers. Example: 3 gives "0.000", so 1.23456
         ' prints as "1.235".
-        Dim FormatString As String = IIf(NumDigitsAfterDecimal > 0, _
+        Dim FormatString As String = If(NumDigitsAfterDecimal > 0, _
             "0." & Left("000000000000000000000000000", NumDigitsAfterDecimal), "0")
 
+        ' WKT writes a dot as the decimal separator, whatever the culture.
         If IncludeZ Then
-            Return Format(GMPoint.X, FormatString) & " " & Format(GMPoint.Y, FormatString) & _
-                    " " & Format(GMPoint.Z, FormatString)
+            Return GMPoint.X.ToString(FormatString, CultureInfo.InvariantCulture) & " " & GMPoint.Y.ToString(FormatString, CultureInfo.InvariantCulture) & _
+                    " " & GMPoint.Z.ToString(FormatString, CultureInfo.InvariantCulture)
         Else
-            Return Format(GMPoint.X, FormatString) & " " & Format(GMPoint.Y, FormatString)
+            Return GMPoint.X.ToString(FormatString, CultureInfo.InvariantCulture) & " " & GMPoint.Y.ToString(FormatString, CultureInfo.InvariantCulture)
         End If
     End Function
 
@@ -341,17 +344,17 @@ Public Module GM2WKT2GM
     End Function
 
     ''' <summary>
-    ''' Expects at least X and Y. Coordinates are split on single spaces, so a doubled space yields
-    ''' an empty item that CDbl cannot convert.
+    ''' Expects at least X and Y, with a dot as the decimal separator. Coordinates are split on
+    ''' single spaces, so a doubled space yields an empty item that cannot be converted.
     ''' </summary>
     Private Function PointGeometryFromWKTCoords(ByVal PointCoords() As String) As point
         Dim newGMPoint As point = CType(CreateObject("GeoMedia.Point"), point)
-        newGMPoint.X = CDbl(PointCoords(0))
-        newGMPoint.Y = CDbl(PointCoords(1))
+        newGMPoint.X = Double.Parse(PointCoords(0), NumberStyles.Float, CultureInfo.InvariantCulture)
+        newGMPoint.Y = Double.Parse(PointCoords(1), NumberStyles.Float, CultureInfo.InvariantCulture)
         ' A third value is stored as Z whether it was written as Z or M. A fourth value is
         ' ignored.
         If PointCoords.Length > 2 Then
-            newGMPoint.Z = CDbl(PointCoords(2))
+            newGMPoint.Z = Double.Parse(PointCoords(2), NumberStyles.Float, CultureInfo.InvariantCulture)
         End If
         Return newGMPoint
     End Function
