@@ -138,6 +138,12 @@ Public Class ClipboardTests
         Editor.chkShowClipboardGeometry.Checked = False
         Assert.Empty(Map.Geometries)
         Editor.chkShowSelectedGeometry.Checked = True
+        ' Another map window becomes the active one: the preview leaves the first for it.
+        Host.GeoApp.ActiveWindow = New Intergraph.GeoMedia.PView.Window
+        Host.SelectNode(0, 0)
+        Assert.Empty(Map.Geometries)
+        Map = Host.GeoApp.ActiveWindow.MapView
+        Assert.NotEmpty(Map.Geometries)
         Host.GeoApp.ActiveWindow.Type = "DataWindow"
         Host.SelectNode(0)
         Assert.Empty(Map.Geometries)

@@ -105,7 +105,7 @@ Partial Friend Class frmGeometryEditor
     Private Sub tvGeometryClipboard_BeforeLabelEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvGeometryClipboard.BeforeLabelEdit
 
         'ENH 1.0.2 cancel changes on read only clipboard entries (e.g. geometry properties)
-        e.CancelEdit = Not IsNothing(tvGeometryClipboard.SelectedNode.Parent) And Not tvGeometryClipboard.SelectedNode.Nodes.Count = 0
+        e.CancelEdit = Not IsNothing(e.Node.Parent)
 
     End Sub
 

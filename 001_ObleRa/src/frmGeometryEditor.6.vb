@@ -201,7 +201,7 @@ Partial Friend Class frmGeometryEditor
 
     Private Sub cmnuDeleteAllClipboardItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuDeleteAllClipboardItem.Click, btnDeleteAllClipboardItem.Click
         'Ask end-user before removing anything from the clipboard treeview
-        If MsgBox(My.Resources.frmGeometryEditorStrings.msgDeleteAllItems, MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton2, My.Resources.frmGeometryEditorStrings.tleDeleteAllItems) = vbYes Then
+        If MsgBox(My.Resources.frmGeometryEditorStrings.msgDeleteAllItems, MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, My.Resources.frmGeometryEditorStrings.tleDeleteAllItems) = vbYes Then
             ' The current-item reference is cleared together with the nodes, so it never points at
             ' a removed node.
             tnClipboardNode = Nothing
@@ -262,6 +262,7 @@ Partial Friend Class frmGeometryEditor
             ' The cursor is reset here too, because the exception may have occurred while the wait
             ' cursor was showing.
             Me.Cursor = Cursors.Default
+            If Not IsNothing(frmGeoJSONEditor) Then frmGeoJSONEditor.Dispose()
             MsgBox(My.Resources.frmGeometryEditorStrings.msgGeometryError & ControlChars.NewLine & ex.Message, MsgBoxStyle.Critical, My.Resources.frmGeometryEditorStrings.tleGeometryError)
         End Try
 
@@ -302,6 +303,7 @@ Partial Friend Class frmGeometryEditor
             ' The cursor is reset here too, because the exception may have occurred while the wait
             ' cursor was showing.
             Me.Cursor = Cursors.Default
+            If Not IsNothing(frmWKTEditor) Then frmWKTEditor.Dispose()
             MsgBox(My.Resources.frmGeometryEditorStrings.msgGeometryError & ControlChars.NewLine & ex.Message, MsgBoxStyle.Critical, My.Resources.frmGeometryEditorStrings.tleGeometryError)
         End Try
     End Sub

@@ -18,14 +18,15 @@ Partial Friend Class frmGeometryEditor
 
         If objGeoApp.ActiveWindow.Type = "MapWindow" Then
             If IsNothing(objPreviewService) Then
-                ' The service is bound once, to the map view that is active when it is created; it
-                ' is only rebuilt after the else branch below has released it.
+                ' The service is created once and rebuilt only after the else branch below has
+                ' released it; each call binds it to the map view that is active now.
                 objPreviewService = objGeoApp.CreateService("GeoMedia.GeometryDigitizeService")
                 objPreviewService.MapView = objGeoApp.ActiveWindow.MapView
             Else
                 If Not IsNothing(objPreviewService.MapView) Then
                     objPreviewService.RemoveAllGeometries()
                 End If
+                objPreviewService.MapView = objGeoApp.ActiveWindow.MapView
             End If
             ' Every call redraws from scratch, so any earlier preview is cleared before anything
             ' is appended.
@@ -43,7 +44,7 @@ Partial Friend Class frmGeometryEditor
                 End If
 
                 'Exclude RasterGeometry from preview
-                If Not IsNothing(tvSelectedGeometry.Nodes(0).Tag) Then
+                If tvSelectedGeometry.Nodes.Count > 0 AndAlso Not IsNothing(tvSelectedGeometry.Nodes(0).Tag) Then
                     ' The root node tag holds the complete selected geometry; raster geometries
                     ' are never previewed.
                     If tvSelectedGeometry.Nodes(0).Text <> "RasterGeometry" Then

@@ -151,7 +151,7 @@ Namespace Intergraph.GeoMedia.PView
     ''' <summary>The host's application object, as ObleRa reaches it late-bound.</summary>
     Public Class Application
         Public Property AppMainhWnd As Integer = 1
-        Public ReadOnly Property ActiveWindow As New Window
+        Public Property ActiveWindow As New Window
         Public ReadOnly Property Document As New Document
 
         Public Function CreateService(ByVal ProgId As String) As Object
