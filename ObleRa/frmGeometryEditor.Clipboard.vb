@@ -8,10 +8,6 @@ Imports System.Xml.XPath
 Partial Friend Class frmGeometryEditor
     Inherits System.Windows.Forms.Form
 
-#Region "Declarations"
-
-#End Region
-
 #Region "Procedure Definitions"
 
     ''' <summary>

@@ -4,15 +4,6 @@ Imports Intergraph.GeoMedia.PBasic
 Partial Friend Class frmGeometryEditor
   Inherits System.Windows.Forms.Form
 
-
-#Region "Geometry Editor Declarations"
-#End Region
-
-#Region "Geometry Editor Property Declarations"
-
-#End Region
-
-
   Private Sub cmnuReverseDirection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmnuReverseDirection.Click, btnReverse.Click
     Cursor = Cursors.WaitCursor
 

@@ -20,7 +20,7 @@ Partial Friend Class frmGeometryEditor
         If tvGeometryClipboard.SelectedNode.Nodes.Count = 0 Then
             ' A Nothing label means the text was left unchanged, so it is not rejected.
             If IsNumeric(e.Label) = False And Not IsNothing(e.Label) Then
-                MsgBox(My.Resources.frmGeometryEditorStrings.msgInvalidInput, 16, My.Resources.frmGeometryEditorStrings.tleInvalidInput)
+                MsgBox(My.Resources.frmGeometryEditorStrings.msgInvalidInput, MsgBoxStyle.Critical, My.Resources.frmGeometryEditorStrings.tleInvalidInput)
                 e.CancelEdit = True
             End If
             Exit Sub

@@ -4,15 +4,6 @@ Imports Intergraph.GeoMedia
 Partial Friend Class frmGeometryEditor
     Inherits System.Windows.Forms.Form
 
-    ' Clipboard stuff
-
-    ' Geometry preview
-
-    ' Styledefinitions for SelectedGeometry
-
-    ' Styledefinitions for Clipboard Geometry
-
-
 #Region "Geometry Preview"
     Private Sub ShowPreview()
 
