@@ -110,44 +110,44 @@ Partial Friend Class frmGeometryEditor
   End Sub
 
   Private Function CopyStatus() As Boolean
-    Dim vHasGeometry As Boolean = True
+    Dim vEnabled As Boolean = True
 
     If IsNothing(tvSelectedGeometry.SelectedNode) Then
-      vHasGeometry = False
+      vEnabled = False
     ElseIf tvSelectedGeometry.Nodes.Item(0).Text = "RasterGeometry" Then
-      vHasGeometry = False
+      vEnabled = False
     ElseIf intGeometrySubtype = gmgstGeometrySubtype.unknown Or intGeometrySubtype = gmgstGeometrySubtype.Coverage Then
-      vHasGeometry = False
+      vEnabled = False
     ElseIf tvSelectedGeometry.Nodes.Item(0).Nodes.Count = 0 Then
-      vHasGeometry = False
+      vEnabled = False
     ElseIf IsNothing(tvSelectedGeometry.SelectedNode.Tag) Then
       ' An untagged node is copyable only when it is a numeric leaf or when its first child is
       ' numeric. Other label nodes are not copyable.
       If (tvSelectedGeometry.SelectedNode.Nodes.Count = 0 And Not IsNumeric(tvSelectedGeometry.SelectedNode.Text)) _
               OrElse (tvSelectedGeometry.SelectedNode.Nodes.Count > 0 AndAlso Not IsNumeric(tvSelectedGeometry.SelectedNode.FirstNode.Text)) Then
-        vHasGeometry = False
+        vEnabled = False
       End If
     End If
 
-    Return vHasGeometry
+    Return vEnabled
   End Function
 
   Private Function InsertBeforeStatus() As Boolean
-    Dim vHasGeometry As Boolean = False
+    Dim vEnabled As Boolean = False
 
     If bolGeometryIsReadonly Then
-      vHasGeometry = False
+      vEnabled = False
     ElseIf IsNothing(tnClipboardNode) Then
       'Let's check to see if a geometry object has been placed within the clipboard.
-      vHasGeometry = False
+      vEnabled = False
     ElseIf IsNothing(tvSelectedGeometry.SelectedNode) Then
       'Let's check to see if a geometry object has been selected within the tree view.
-      vHasGeometry = False
+      vEnabled = False
     ElseIf (IsNothing(tnClipboardNode.Tag) = True) Or (TypeOf (tnClipboardNode.Tag) Is Vector) Or (TypeOf (tnClipboardNode.Tag) Is Points) Then
       ' Vectors and Points lists can only replace, never be inserted.
-      vHasGeometry = False
+      vEnabled = False
     ElseIf ((IsNothing(tvSelectedGeometry.SelectedNode.Tag) = True And (tvSelectedGeometry.SelectedNode.Text <> cNoGeometryLabel))) Or (TypeOf (tvSelectedGeometry.SelectedNode.Tag) Is Vector) Or (TypeOf (tvSelectedGeometry.SelectedNode.Tag) Is Points) Then
-      vHasGeometry = False
+      vEnabled = False
     ElseIf (TypeOf tnClipboardNode.Tag Is point) Or (TypeOf tvSelectedGeometry.SelectedNode.Tag Is point) Then
       If TypeOf tnClipboardNode.Tag Is point And TypeOf tvSelectedGeometry.SelectedNode.Tag Is point Then
         If TypeOf tvSelectedGeometry.SelectedNode.Parent.Tag Is Points Then
@@ -155,68 +155,68 @@ Partial Friend Class frmGeometryEditor
           ' marked read-only. So a polygon's read-only last point accepts an insert but its
           ' read-only first point does not.
           If (IsNothing(tvSelectedGeometry.SelectedNode.PrevNode) = False) OrElse Not (tvSelectedGeometry.SelectedNode.Text Like "* (readonly)*") Then
-            vHasGeometry = True
+            vEnabled = True
           Else
-            vHasGeometry = False
+            vEnabled = False
           End If
         Else
-          vHasGeometry = False
+          vEnabled = False
         End If
       Else
-        vHasGeometry = False
+        vEnabled = False
       End If
     ElseIf tnClipboardNode.Tag.type = "TextPointGeometry" Then
       'Let's check to see if the geometry object within the textpoint box is of the same geometry subtype tvSelectedGeometry
-      vHasGeometry = (tvSelectedGeometry.Nodes.Item(0).Text = cNoGeometryLabel) And (intGeometrySubtype = gmgstGeometrySubtype.Text)
+      vEnabled = (tvSelectedGeometry.Nodes.Item(0).Text = cNoGeometryLabel) And (intGeometrySubtype = gmgstGeometrySubtype.Text)
     ElseIf (tvSelectedGeometry.Nodes.Item(0).Text = cNoGeometryLabel) OrElse ((tvSelectedGeometry.SelectedNode.Tag.Type <> "GeometryCollection") AndAlso (IsNothing(tvSelectedGeometry.SelectedNode.Parent) OrElse tvSelectedGeometry.SelectedNode.Parent.Tag.Type = "GeometryCollection")) Then
       'Let's check to see if the geometry object within the clipboard is of the same geometry subtype as the selected geometry object.
       If ((tnClipboardNode.Tag.Type = "PointGeometry") Or (tnClipboardNode.Tag.Type = "OrientedPointGeometry")) And ((intGeometrySubtype = gmgstGeometrySubtype.Point) Or (intGeometrySubtype = gmgstGeometrySubtype.Compound)) Then
-        vHasGeometry = True
+        vEnabled = True
       ElseIf ((tnClipboardNode.Tag.Type = "LineGeometry") Or (tnClipboardNode.Tag.Type = "ArcGeometry") Or (tnClipboardNode.Tag.Type = "PolylineGeometry") Or (tnClipboardNode.Tag.Type = "CompositePolylineGeometry")) And ((intGeometrySubtype = gmgstGeometrySubtype.Line) Or (intGeometrySubtype = gmgstGeometrySubtype.Compound)) Then
-        vHasGeometry = True
+        vEnabled = True
       ElseIf ((tnClipboardNode.Tag.Type = "RectangleGeometry") Or (tnClipboardNode.Tag.Type = "PolygonGeometry") Or (tnClipboardNode.Tag.Type = "BoundaryGeometry") Or (tnClipboardNode.Tag.Type = "CompositePolygonGeometry")) And ((intGeometrySubtype = gmgstGeometrySubtype.Area) Or (intGeometrySubtype = gmgstGeometrySubtype.Compound)) Then
-        vHasGeometry = True
+        vEnabled = True
       ElseIf ((tnClipboardNode.Tag.Type = "GeometryCollection") And (tvSelectedGeometry.Nodes.Item(0).Text = cNoGeometryLabel)) Then
         ' A collection pasted into an empty feature is accepted for Compound. For Line, Area or
         ' Point, its members must match that subtype, and any other subtype leaves the result
         ' False.
         Select Case intGeometrySubtype
           Case gmgstGeometrySubtype.Compound
-            vHasGeometry = True
+            vEnabled = True
           Case gmgstGeometrySubtype.Line, gmgstGeometrySubtype.Area, gmgstGeometrySubtype.Point
-            vHasGeometry = (GeometryCollectionSubtype(tnClipboardNode.Tag) = intGeometrySubtype)
+            vEnabled = (GeometryCollectionSubtype(tnClipboardNode.Tag) = intGeometrySubtype)
         End Select
       End If
     End If
 
-    Return vHasGeometry
+    Return vEnabled
   End Function
 
   Private Function ReplaceStatus() As Boolean
-    Dim vHasGeometry As Boolean = False
+    Dim vEnabled As Boolean = False
 
     If bolGeometryIsReadonly Then
-      vHasGeometry = False
+      vEnabled = False
     ElseIf IsNothing(tnClipboardNode) Then
       'Let's check to see if a geometry object has been placed within the clipboard.
-      vHasGeometry = False
+      vEnabled = False
     ElseIf IsNothing(tvSelectedGeometry.SelectedNode) Then
       'Let's check to see if a geometry object has been selected within the tree view.
-      vHasGeometry = False
+      vEnabled = False
     ElseIf tvSelectedGeometry.Nodes.Item(0).Text = cNoGeometryLabel Then
       'If no geometry is specified for the feature there's nothing to replace.
-      vHasGeometry = False
+      vEnabled = False
     ElseIf (IsNothing(tvSelectedGeometry.SelectedNode.Tag) = True And IsNothing(tnClipboardNode.Tag) = True) Then
       ' Two untagged nodes, such as value or property nodes, may replace each other.
-      vHasGeometry = True
+      vEnabled = True
     ElseIf (TypeOf (tvSelectedGeometry.SelectedNode.Tag) Is Vector) And (TypeOf (tnClipboardNode.Tag) Is Vector) Then
-      vHasGeometry = True
+      vEnabled = True
     ElseIf (TypeOf (tvSelectedGeometry.SelectedNode.Tag) Is point) And (TypeOf (tnClipboardNode.Tag) Is point) Then
       ' Read-only points keep a polygon closed, so they cannot be replaced one at a time.
       If (tvSelectedGeometry.SelectedNode.Text Like "* (readonly)*") = False Then
-        vHasGeometry = True
+        vEnabled = True
       Else
-        vHasGeometry = False
+        vEnabled = False
       End If
     ElseIf (TypeOf (tvSelectedGeometry.SelectedNode.Tag) Is Points) And (TypeOf (tnClipboardNode.Tag) Is Points) Then
       If tvSelectedGeometry.SelectedNode.Parent.Tag.Type = "PolygonGeometry" Then
@@ -225,31 +225,31 @@ Partial Friend Class frmGeometryEditor
         If (tnClipboardNode.Tag.Item(1).X = tnClipboardNode.Tag.Item(tnClipboardNode.Tag.Count).X _
                 And tnClipboardNode.Tag.Item(1).Y = tnClipboardNode.Tag.Item(tnClipboardNode.Tag.Count).Y _
                 And tnClipboardNode.Tag.Item(1).Z = tnClipboardNode.Tag.Item(tnClipboardNode.Tag.Count).Z) Then 'A geometry must start and stop at the same point.
-          vHasGeometry = True
+          vEnabled = True
         Else
-          vHasGeometry = False
+          vEnabled = False
         End If
       Else
         ' Outside polygons, a Points list can be replaced only when its owner is a top-level
         ' geometry or a member of a GeometryCollection. Points nested deeper, such as inside a
         ' composite, are excluded.
         If (IsNothing(tvSelectedGeometry.SelectedNode.Parent.Parent) = True) OrElse (tvSelectedGeometry.SelectedNode.Parent.Parent.Tag.Type = "GeometryCollection") Then
-          vHasGeometry = True
+          vEnabled = True
         Else
-          vHasGeometry = False
+          vEnabled = False
         End If
       End If
     ElseIf (TypeOf tnClipboardNode.Tag Is RectangleGeometry) Or (TypeOf tnClipboardNode.Tag Is PolygonGeometry) Or (TypeOf tnClipboardNode.Tag Is CompositePolygonGeometry) Then
       'Make sure the exterior is replaced when pasting into Rectangle, Polygon, and Composite Polygons.
       If tvSelectedGeometry.SelectedNode.Text Like "Exterior: *" Then
         ' Area geometries may only replace a node labelled as an exterior.
-        vHasGeometry = True
+        vEnabled = True
       Else
-        vHasGeometry = False
+        vEnabled = False
       End If
     End If
 
-    Return vHasGeometry
+    Return vEnabled
   End Function
 
   ''' <summary>

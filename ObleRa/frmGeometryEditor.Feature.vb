@@ -223,7 +223,7 @@ Partial Friend Class frmGeometryEditor
     ''' </summary>
     Private Function GetGeometryfieldname(ByVal SelectedRecordObject As Object) As String
         Dim strResolvedGeometryfieldname As String
-        Dim objExpandedPropertySet As Object
+        Dim objExtendedPropertySet As Object
         Dim objGfield As Object
 
         strResolvedGeometryfieldname = ""
@@ -235,8 +235,8 @@ Partial Friend Class frmGeometryEditor
         If strResolvedGeometryfieldname = "" Then
             Try
                 'Check for ExtendedPropertySet
-                objExpandedPropertySet = SelectedRecordObject.Recordset.GetExtension("ExtendedPropertySet")
-                strResolvedGeometryfieldname = objExpandedPropertySet.GetValue("PrimaryGeometryFieldName")
+                objExtendedPropertySet = SelectedRecordObject.Recordset.GetExtension("ExtendedPropertySet")
+                strResolvedGeometryfieldname = objExtendedPropertySet.GetValue("PrimaryGeometryFieldName")
             Catch objError As Exception
                 strResolvedGeometryfieldname = ""
             End Try
@@ -320,33 +320,33 @@ Partial Friend Class frmGeometryEditor
     ''' GField.
     ''' </summary>
     Private Function GetGeometrySubtype(ByVal SelectedRecord As Object, ByVal Geometryfieldname As String, ByVal GeometryObject As Object) As gmgstGeometrySubtype
-        Dim objExpandedPropertySet As Object
-        Dim intGeometryTypeFromBLOB As frmGeometryEditor.gmgstGeometrySubtype
+        Dim objExtendedPropertySet As Object
+        Dim varGeometrySubtype As gmgstGeometrySubtype
         Dim objCurrentGfield As Object
 
         'First try to find GeometryType from PropertySet
         Try
-            objExpandedPropertySet = SelectedRecord.GetExtension("ExtendedPropertySet")
-            intGeometryTypeFromBLOB = objExpandedPropertySet.GetValue("GeometryType")
+            objExtendedPropertySet = SelectedRecord.GetExtension("ExtendedPropertySet")
+            varGeometrySubtype = objExtendedPropertySet.GetValue("GeometryType")
         Catch objError As Exception
-            intGeometryTypeFromBLOB = gmgstGeometrySubtype.unknown
+            varGeometrySubtype = gmgstGeometrySubtype.unknown
         End Try
         'Second try to find GeometryType by Gmgeometrysubtype from Gfield
-        If intGeometryTypeFromBLOB = gmgstGeometrySubtype.unknown Or intGeometryTypeFromBLOB = 33 Then
+        If varGeometrySubtype = gmgstGeometrySubtype.unknown Or varGeometrySubtype = 33 Then
             Try
                 objCurrentGfield = SelectedRecord.GFields(Geometryfieldname)
-                intGeometryTypeFromBLOB = objCurrentGfield.SubType
+                varGeometrySubtype = objCurrentGfield.SubType
             Catch objError As Exception
-                intGeometryTypeFromBLOB = gmgstGeometrySubtype.unknown
+                varGeometrySubtype = gmgstGeometrySubtype.unknown
             End Try
         End If
 
         'Third try to find GeometryType by Geometry Object
-        If intGeometryTypeFromBLOB = gmgstGeometrySubtype.unknown Then
-            intGeometryTypeFromBLOB = GetGeometryTypeFromCurrentRecord(GeometryObject)
+        If varGeometrySubtype = gmgstGeometrySubtype.unknown Then
+            varGeometrySubtype = GetGeometryTypeFromCurrentRecord(GeometryObject)
         End If
 
-        Return intGeometryTypeFromBLOB
+        Return varGeometrySubtype
     End Function
 
 
