@@ -36,7 +36,7 @@ Public Module GM2WKT2GM
                                 NumDigitsAfterDecimal, IncludeZ) & ")"
 
             Case "GeometryCollection"
-                Dim i, j As Integer, subGeomObj As Object
+                Dim i, j As Integer
                 Select Case GetGeometryCollectionType(GeometryObject)
                     Case GeometryType.Point, GeometryType.Polygon, GeometryType.LineString
                         ' The enum member name becomes the WKT type, e.g. "MultiLineString", so
@@ -56,11 +56,9 @@ Public Module GM2WKT2GM
                         ' output reads back through WKT2Geometry.
                         outWKTstring &= "GeometryCollection " & strZdesignator & "(" & vbCrLf
                         For j = 1 To GeometryObject.Count - 1
-                            subGeomObj = GeometryObject.Item(j)
-                            outWKTstring &= Geometry2WKT(subGeomObj, NumDigitsAfterDecimal, IncludeZ) & "," & vbCrLf
+                            outWKTstring &= Geometry2WKT(GeometryObject.Item(j), NumDigitsAfterDecimal, IncludeZ) & "," & vbCrLf
                         Next
-                        subGeomObj = GeometryObject.Item(GeometryObject.Count)
-                        outWKTstring &= Geometry2WKT(subGeomObj, NumDigitsAfterDecimal, IncludeZ) & ")"
+                        outWKTstring &= Geometry2WKT(GeometryObject.Item(GeometryObject.Count), NumDigitsAfterDecimal, IncludeZ) & ")"
                 End Select
 
             Case "RasterGeometry", "RectangleGeometry"

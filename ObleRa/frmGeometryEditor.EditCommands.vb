@@ -48,8 +48,7 @@ Partial Friend Class frmGeometryEditor
 
         ElseIf tvSelectedGeometry.Nodes(0).Text = cNoGeometryLabel Then
             'There's no geometry in the current property, just replace the "no geometry" with the clip board object 
-            Dim obj As Object = CloneGeometryObject(tnClipboardNode.Tag)
-            FillSelectedGeometryInTreeview(obj)
+            FillSelectedGeometryInTreeview(CloneGeometryObject(tnClipboardNode.Tag))
 
         ElseIf IsNothing(tvSelectedGeometry.SelectedNode.Parent) Then
             ' The root has no parent, so the clipboard object and the current geometry are wrapped
@@ -183,12 +182,10 @@ Partial Friend Class frmGeometryEditor
         'a) A main point and it's linear ring points with lng- &latitude, z-value and distance/bearing
         '   being treated as a single unit
         'b) Specific property value handles
-        Dim idxSelected As Integer
         If TypeOf tvSelectedGeometry.SelectedNode.Tag Is PBasic.point Then
 
-            idxSelected = tvSelectedGeometry.SelectedNode.Index
             ' Index + 1 turns the 0-based tree index into the 1-based collection position.
-            tvSelectedGeometry.SelectedNode.Parent.Tag.Remove(idxSelected + 1)
+            tvSelectedGeometry.SelectedNode.Parent.Tag.Remove(tvSelectedGeometry.SelectedNode.Index + 1)
 
             'Increment down all points
             Dim tnPoint As TreeNode = tvSelectedGeometry.SelectedNode

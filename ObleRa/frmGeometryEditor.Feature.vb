@@ -322,7 +322,6 @@ Partial Friend Class frmGeometryEditor
     Private Function GetGeometrySubtype(ByVal SelectedRecord As Object, ByVal Geometryfieldname As String, ByVal GeometryObject As Object) As gmgstGeometrySubtype
         Dim objExtendedPropertySet As Object
         Dim varGeometrySubtype As gmgstGeometrySubtype
-        Dim objCurrentGfield As Object
 
         'First try to find GeometryType from PropertySet
         Try
@@ -334,8 +333,7 @@ Partial Friend Class frmGeometryEditor
         'Second try to find GeometryType by Gmgeometrysubtype from Gfield
         If varGeometrySubtype = gmgstGeometrySubtype.unknown Or varGeometrySubtype = 33 Then
             Try
-                objCurrentGfield = SelectedRecord.GFields(Geometryfieldname)
-                varGeometrySubtype = objCurrentGfield.SubType
+                varGeometrySubtype = SelectedRecord.GFields(Geometryfieldname).SubType
             Catch objError As Exception
                 varGeometrySubtype = gmgstGeometrySubtype.unknown
             End Try
